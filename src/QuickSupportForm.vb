@@ -292,7 +292,7 @@ Partial Public Class QuickSupportForm
         Dim uvCheckExists As Boolean = FindInstallLocation("UltraViewer version", installPath, uvCurVersion)
         If uvCheckExists AndAlso Len(uvCurVersion) <> 0 Then
 
-            Dim cmpResult As Boolean = SupportUtilities.VersionAIsLessThanOrEqualVersionB(uvCurVersion, AllowedVersion)
+            Dim cmpResult As Boolean = SupportUtilities.VersionAIsLessThanOrEqualVersionB(AllowedVersion, uvCurVersion)
             If Not cmpResult Then
                 If IsDesktopRunning() Then
                     If MsgBox(StatusMessages(2), MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, "UltraViewerQS") = MsgBoxResult.Cancel Then
