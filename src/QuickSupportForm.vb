@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 Partial Public Class QuickSupportForm
 #Region "Declare variables and constants"
     Public Const StartupFlag As Integer = 1
-    Public Const ConsoleUrl As String = "https://console.remote-desk.example"
+    Public Shared ReadOnly ConsoleUrl As String = If(Environment.GetEnvironmentVariable("QUICKSUPPORT_CONSOLE_URL"), "https://console.remote-desk.example")
 
     Public QuickSupportTitle As String
     Public QuickSupportDescription As String
