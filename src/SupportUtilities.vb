@@ -51,7 +51,7 @@ Public Class SupportUtilities
     ''' </summary>
     Public Shared Function FixBase64ForImage(text As String) As String
         Dim base64 As String = Regex.Replace(Regex.Replace(text, "^\s*data:[^,]*,", ""), "\s", "")
-        Return base64.PadRight((base64.Length + 3) \ 4 * 4, "="c)
+        Return base64.PadRight(((base64.Length + 3) \ 4) * 4, "="c)
     End Function
 
     ''' <summary>
