@@ -18,6 +18,7 @@ Partial Public Class QuickSupportForm
     Public SumCheckValue As String
 
     Public DownloadCompleted As New ManualResetEvent(False)
+    Public DownloadFailed As Boolean
     Public Downloader As New WebClient
 
     Public AllowedVersion As String = "6.3.0"
@@ -325,6 +326,9 @@ Partial Public Class QuickSupportForm
         Downloader.DownloadFileAsync(New Uri(profileUrl), newFileTemp)
 
         DownloadCompleted.WaitOne()
+        If DownloadFailed Then
+            Return False
+        End If
         Application.OpenForms.Item("Form1").Invoke(Sub()
                                                        Me.ProgressIndicator.Value = 0
                                                        Me.ControlBox = False
@@ -359,6 +363,7 @@ Partial Public Class QuickSupportForm
 
 
     Private Sub DownloadCompleteHandler(sender As WebClient, e As System.ComponentModel.AsyncCompletedEventArgs)
+        DownloadFailed = e.Cancelled OrElse e.Error IsNot Nothing
         DownloadCompleted.Set()
 
     End Sub
