@@ -380,51 +380,52 @@ Partial Public Class QuickSupportForm
         Return CInt(version_array(0)) & "." & CInt(version_array(1)) & "." & CInt(version_array(2))
     End Function
     Public Function FindInstallLocation(prName As String, ByRef uvDir As String, ByRef version As String) As Boolean
-        My.Computer.Registry.CurrentUser.CreateSubKey("Software\UltraViewer")
-        Dim key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\UltraViewer", True)
-        uvDir = key.GetValue("InstallLocation", "")
-        If Len(uvDir) > 0 Then
+        My.Computer.Registry.CurrentUser.CreateSubKey("Software\UltraViewer").Close()
+        Using key = My.Computer.Registry.CurrentUser.OpenSubKey("Software\UltraViewer", True)
+            uvDir = key.GetValue("InstallLocation", "")
+            If Len(uvDir) > 0 Then
 
-            Dim uvexeFile = Path.Combine(uvDir, "UltraViewer_Desktop.exe")
-            If File.Exists(uvexeFile) Then
+                Dim uvexeFile = Path.Combine(uvDir, "UltraViewer_Desktop.exe")
+                If File.Exists(uvexeFile) Then
+                    Dim languagePack = Path.Combine(uvDir, "Language\LanguageList.ini")
+                    If Not File.Exists(languagePack) Then
+                        Return False
+                    End If
+                    version = GetTrueVersion(uvexeFile)
+                    Return True
+                End If
+
+            End If
+
+            If File.Exists("C:\Program Files (x86)\UltraViewer\UltraViewer_Desktop.exe") Then
+                uvDir = "C:\Program Files (x86)\UltraViewer\"
+                version = GetTrueVersion("C:\Program Files (x86)\UltraViewer\UltraViewer_Desktop.exe")
                 Dim languagePack = Path.Combine(uvDir, "Language\LanguageList.ini")
                 If Not File.Exists(languagePack) Then
                     Return False
+                Else
+                    Return True
                 End If
-                version = GetTrueVersion(uvexeFile)
-                Return True
+
             End If
 
-        End If
+            GetProgramInfo("UltraViewer ", uvDir, version)
 
-        If File.Exists("C:\Program Files (x86)\UltraViewer\UltraViewer_Desktop.exe") Then
-            uvDir = "C:\Program Files (x86)\UltraViewer\"
-            version = GetTrueVersion("C:\Program Files (x86)\UltraViewer\UltraViewer_Desktop.exe")
-            Dim languagePack = Path.Combine(uvDir, "Language\LanguageList.ini")
-            If Not File.Exists(languagePack) Then
-                Return False
-            Else
-                Return True
-            End If
-
-        End If
-
-        GetProgramInfo("UltraViewer ", uvDir, version)
-
-        If Len(uvDir) > 0 Then
-            key.SetValue("InstallLocation", uvDir)
-            Dim uvexeFile = Path.Combine(uvDir, "UltraViewer_Desktop.exe")
-            If File.Exists(uvexeFile) Then
-                Dim languagePack = Path.Combine(uvDir, "Language\LanguageList.ini")
-                If Not File.Exists(languagePack) Then
-                    Return False
+            If Len(uvDir) > 0 Then
+                key.SetValue("InstallLocation", uvDir)
+                Dim uvexeFile = Path.Combine(uvDir, "UltraViewer_Desktop.exe")
+                If File.Exists(uvexeFile) Then
+                    Dim languagePack = Path.Combine(uvDir, "Language\LanguageList.ini")
+                    If Not File.Exists(languagePack) Then
+                        Return False
+                    End If
+                    version = GetTrueVersion(uvexeFile)
+                    Return True
                 End If
-                version = GetTrueVersion(uvexeFile)
-                Return True
+
             End If
 
-        End If
-
+        End Using
         Return False
 
     End Function
