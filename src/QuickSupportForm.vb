@@ -37,7 +37,7 @@ Partial Public Class QuickSupportForm
     End Sub
 
 #Region "Form events"
-    Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub QuickSupportForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         EnableTls()
         If InStr(Command(), "-nomutex") = 0 Then
             EnsureSingleInstance("UltraViewerQuickSupportStarter", True)
@@ -75,9 +75,9 @@ Partial Public Class QuickSupportForm
     End Sub
 
 
-    Public Shared Function EnsureSingleInstance(path As String, Optional ByVal releaseMutex As Boolean = False) As Boolean
+    Public Shared Function EnsureSingleInstance(mutexName As String, Optional ByVal keepMutex As Boolean = False) As Boolean
         Dim createNew As Boolean
-        SingleInstanceMutex = New Threading.Mutex(True, path, createNew)
+        SingleInstanceMutex = New Threading.Mutex(True, mutexName, createNew)
 
         If Not createNew Then
 
@@ -85,7 +85,7 @@ Partial Public Class QuickSupportForm
             End
             Return True
         Else
-            If Not releaseMutex Then
+            If Not keepMutex Then
                 SingleInstanceMutex.ReleaseMutex()
                 SingleInstanceMutex.Close()
             End If
@@ -131,10 +131,10 @@ Partial Public Class QuickSupportForm
             p.Dispose()
         Next
     End Sub
-    Friend Function IsDesktopRunning(Optional str As String = "UltraViewer_Desktop") As Boolean
-        Dim fooProcess() As Process
-        fooProcess = Process.GetProcessesByName(str)
-        If fooProcess.Length > 0 Then
+    Friend Function IsDesktopRunning(Optional processName As String = "UltraViewer_Desktop") As Boolean
+        Dim processes() As Process
+        processes = Process.GetProcessesByName(processName)
+        If processes.Length > 0 Then
             Return True
         Else
             Return False
@@ -142,7 +142,7 @@ Partial Public Class QuickSupportForm
 
     End Function
 
-    Private Sub BgMainWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles MainWorker.DoWork
+    Private Sub MainWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles MainWorker.DoWork
         Dim currentPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         Dim qsID As Integer = 0
         Dim sumCheck As String = ""
@@ -186,12 +186,12 @@ Partial Public Class QuickSupportForm
         Try
             Dim iniFileUV As String = Path.Combine(GetDataFolder(), "UVQuickSupportSettings.ini")
 
-            Dim profileUrl As String = ""
-            DownloadQuickSupportInfo(qsID, iniFileUV, profileUrl, language, sumCheck)
+            Dim setupUrl As String = ""
+            DownloadQuickSupportInfo(qsID, iniFileUV, setupUrl, language, sumCheck)
 
             Dim installPath As String = ""
             Dim uvExeFile As String = ""
-            Dim ret As Boolean = EnsureDesktopInstalled(uvExeFile, profileUrl, installPath)
+            Dim ret As Boolean = EnsureDesktopInstalled(uvExeFile, setupUrl, installPath)
             If ret = False OrElse Len(installPath) = 0 Then
                 MsgBox(StatusMessages(0), MsgBoxStyle.Critical, "UltraViewerQS")
                 End
@@ -209,7 +209,7 @@ Partial Public Class QuickSupportForm
     End Sub
 
 
-    Public Sub DownloadQuickSupportInfo(qsID As Integer, iniFile As String, ByRef profileUrl As String, ByRef [language] As String, Optional sumCheck As String = "")
+    Public Sub DownloadQuickSupportInfo(qsID As Integer, iniFile As String, ByRef setupUrl As String, ByRef [language] As String, Optional sumCheck As String = "")
 
         Dim postData As NameValueCollection = New NameValueCollection()
 
@@ -254,41 +254,41 @@ Partial Public Class QuickSupportForm
         End If
         Dim Doc As Object = JsonParser.JsonDeserialize(texts)
 
-        Dim compressString = New StringBuilder()
-        compressString.AppendLine(Doc("title").ToString())
+        Dim iniText = New StringBuilder()
+        iniText.AppendLine(Doc("title").ToString())
         Dim description As String = Doc("description").ToString()
         description = Replace(description, vbCrLf, "\n")
         description = Replace(description, vbLf, "\n")
         description = Replace(description, vbCr, "\n")
-        compressString.AppendLine(Replace(description, vbLf, "\n"))
+        iniText.AppendLine(Replace(description, vbLf, "\n"))
         Dim LogoStr As Object = SupportUtilities.FixBase64ForImage(Doc("logo").ToString())
 
-        compressString.AppendLine(LogoStr)
-        compressString.AppendLine(Doc("text_color").ToString)
-        compressString.AppendLine(Doc("bg_color").ToString)
-        compressString.AppendLine(Doc("password_type").ToString)
-        compressString.AppendLine(Doc("password_length").ToString)
-        compressString.AppendLine(qsID)
-        profileUrl = Doc("LatestVersionDownloadUrl").ToString()
-        compressString.AppendLine(qsID)
+        iniText.AppendLine(LogoStr)
+        iniText.AppendLine(Doc("text_color").ToString)
+        iniText.AppendLine(Doc("bg_color").ToString)
+        iniText.AppendLine(Doc("password_type").ToString)
+        iniText.AppendLine(Doc("password_length").ToString)
+        iniText.AppendLine(qsID)
+        setupUrl = Doc("LatestVersionDownloadUrl").ToString()
+        iniText.AppendLine(qsID)
         If Len([language]) = 0 Then
             [language] = Doc("language").ToString()
         End If
         SetMessages([language])
-        compressString.AppendLine([language])
+        iniText.AppendLine([language])
 
         Try
             AllowedVersion = Doc("VersionAllowQuickSupport").ToString()
         Catch ex As Exception
 
         End Try
-        System.IO.File.WriteAllText(iniFile, compressString.ToString())
+        System.IO.File.WriteAllText(iniFile, iniText.ToString())
 
 
     End Sub
 
 
-    Public Function EnsureDesktopInstalled(ByRef uvExeFile As String, profileUrl As String, Optional ByRef installPath As String = "") As Boolean
+    Public Function EnsureDesktopInstalled(ByRef uvExeFile As String, setupUrl As String, Optional ByRef installPath As String = "") As Boolean
         Dim uvCurVersion As String = ""
         Dim uvCheckExists As Boolean = FindInstallLocation("UltraViewer version", installPath, uvCurVersion)
         If uvCheckExists AndAlso Len(uvCurVersion) <> 0 Then
@@ -323,7 +323,7 @@ Partial Public Class QuickSupportForm
         AddHandler Downloader.DownloadProgressChanged, AddressOf DownloadProgressChangedHandler
 
         AddHandler Downloader.DownloadFileCompleted, New System.ComponentModel.AsyncCompletedEventHandler(AddressOf DownloadCompleteHandler)
-        Downloader.DownloadFileAsync(New Uri(profileUrl), newFileTemp)
+        Downloader.DownloadFileAsync(New Uri(setupUrl), newFileTemp)
 
         DownloadCompleted.WaitOne()
         If DownloadFailed Then
@@ -450,7 +450,7 @@ Partial Public Class QuickSupportForm
     ''' Hàm thực hiện hiển thị số liệu phần trăm download ước lượng, không có giá trị thực tế, chạy theo thời gian.
     ''' Tính năng này thực hiện vì giả sử quá trình theo dõi download ảo trên thực tế quá lâu thì phải giả lập một đoạn để cải thiện trải nghiệm người dùng.
     ''' </summary>
-    Private Sub tmEstimateInstallProgress_Tick(sender As Object, e As EventArgs) Handles InstallTimer.Tick
+    Private Sub InstallTimer_Tick(sender As Object, e As EventArgs) Handles InstallTimer.Tick
         Dim value As Integer = ProgressIndicator.Value + 1
         If value > 99 Then
             value = 99
@@ -461,7 +461,7 @@ Partial Public Class QuickSupportForm
     End Sub
 #End Region
 
-    Private Sub BgMainWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles MainWorker.RunWorkerCompleted
+    Private Sub MainWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles MainWorker.RunWorkerCompleted
         End
     End Sub
 End Class
