@@ -55,18 +55,18 @@ Partial Public Class QuickSupportForm
 
     Sub EnableTls()
 
-        Dim arrSecuProtocol(4) As Integer
+        Dim protocols(4) As Integer
 
-        arrSecuProtocol(0) = 192
-        arrSecuProtocol(1) = 768
-        arrSecuProtocol(2) = 3072
-        arrSecuProtocol(3) = 12288
+        protocols(0) = SecurityProtocolType.Tls
+        protocols(1) = SecurityProtocolType.Tls11
+        protocols(2) = SecurityProtocolType.Tls12
+        protocols(3) = SecurityProtocolType.Tls13
 
-        arrSecuProtocol(4) = 48
-        For Each prtc As Integer In arrSecuProtocol
+        protocols(4) = SecurityProtocolType.Ssl3
+        For Each protocol As Integer In protocols
 
             Try
-                System.Net.ServicePointManager.SecurityProtocol = System.Net.ServicePointManager.SecurityProtocol Or prtc
+                ServicePointManager.SecurityProtocol = ServicePointManager.SecurityProtocol Or protocol
 
             Catch ex As Exception
 
