@@ -26,7 +26,7 @@ Partial Public Class QuickSupportForm
     Public StatusMessages(5) As String
     Public FormShown As New ManualResetEvent(False)
 
-    Public Shared SingleInstanceMutex As System.Threading.Mutex
+    Public Shared SingleInstanceMutex As Mutex
 
 
 #End Region
@@ -77,11 +77,11 @@ Partial Public Class QuickSupportForm
 
     Public Shared Function EnsureSingleInstance(mutexName As String, Optional ByVal keepMutex As Boolean = False) As Boolean
         Dim createNew As Boolean
-        SingleInstanceMutex = New Threading.Mutex(True, mutexName, createNew)
+        SingleInstanceMutex = New Mutex(True, mutexName, createNew)
 
         If Not createNew Then
 
-            System.Windows.Forms.Application.ExitThread()
+            Application.ExitThread()
             End
             Return True
         Else
@@ -100,7 +100,7 @@ Partial Public Class QuickSupportForm
             Directory.CreateDirectory(app_data_folder)
         End If
 
-        Return Path.Combine(Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "UltraViewer\")
+        Return app_data_folder
     End Function
 
     Sub SetMessages(language As String)
@@ -143,7 +143,7 @@ Partial Public Class QuickSupportForm
     End Function
 
     Private Sub MainWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles MainWorker.DoWork
-        Dim currentPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
+        Dim currentPath As String = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
         Dim qsID As Integer = 0
         Dim sumCheck As String = ""
         If Command().Contains("-id") Then
@@ -198,7 +198,7 @@ Partial Public Class QuickSupportForm
             End If
             Dim uvExePath As String = Path.Combine(installPath, "UltraViewer_Desktop.exe")
 
-            SupportUtilities.StartAppAndWait(Path.Combine(installPath, "UltraViewer_Desktop.exe"), "-quicksupportini:" + iniFileUV.Replace(":\", ";\"))
+            SupportUtilities.StartAppAndWait(uvExePath, "-quicksupportini:" + iniFileUV.Replace(":\", ";\"))
             End
         Catch ex As Exception
             MsgBox("An error occured:" & SupportUtilities.GetMsgWithoutSystemUICulture(ex), MsgBoxStyle.Critical, "UltraViewer")
@@ -209,7 +209,7 @@ Partial Public Class QuickSupportForm
     End Sub
 
 
-    Public Sub DownloadQuickSupportInfo(qsID As Integer, iniFile As String, ByRef setupUrl As String, ByRef [language] As String, Optional sumCheck As String = "")
+    Public Sub DownloadQuickSupportInfo(qsID As Integer, iniFile As String, ByRef setupUrl As String, ByRef language As String, Optional sumCheck As String = "")
 
         Dim postData As NameValueCollection = New NameValueCollection()
 
@@ -236,7 +236,7 @@ Partial Public Class QuickSupportForm
         End Try
 
 
-        Dim texts As String = (New System.Text.UTF8Encoding()).GetString(bytes)
+        Dim texts As String = Encoding.UTF8.GetString(bytes)
 
         Dim headersCollection As WebHeaderCollection = Downloader.ResponseHeaders
 
@@ -261,7 +261,7 @@ Partial Public Class QuickSupportForm
         description = Replace(description, vbLf, "\n")
         description = Replace(description, vbCr, "\n")
         iniText.AppendLine(Replace(description, vbLf, "\n"))
-        Dim LogoStr As Object = SupportUtilities.FixBase64ForImage(Doc("logo").ToString())
+        Dim LogoStr As String = SupportUtilities.FixBase64ForImage(Doc("logo").ToString())
 
         iniText.AppendLine(LogoStr)
         iniText.AppendLine(Doc("text_color").ToString)
@@ -271,18 +271,18 @@ Partial Public Class QuickSupportForm
         iniText.AppendLine(qsID)
         setupUrl = Doc("LatestVersionDownloadUrl").ToString()
         iniText.AppendLine(qsID)
-        If Len([language]) = 0 Then
-            [language] = Doc("language").ToString()
+        If Len(language) = 0 Then
+            language = Doc("language").ToString()
         End If
-        SetMessages([language])
-        iniText.AppendLine([language])
+        SetMessages(language)
+        iniText.AppendLine(language)
 
         Try
             AllowedVersion = Doc("VersionAllowQuickSupport").ToString()
         Catch ex As Exception
 
         End Try
-        System.IO.File.WriteAllText(iniFile, iniText.ToString())
+        File.WriteAllText(iniFile, iniText.ToString())
 
 
     End Sub
@@ -322,7 +322,7 @@ Partial Public Class QuickSupportForm
 
         AddHandler Downloader.DownloadProgressChanged, AddressOf DownloadProgressChangedHandler
 
-        AddHandler Downloader.DownloadFileCompleted, New System.ComponentModel.AsyncCompletedEventHandler(AddressOf DownloadCompleteHandler)
+        AddHandler Downloader.DownloadFileCompleted, AddressOf DownloadCompleteHandler
         Downloader.DownloadFileAsync(New Uri(setupUrl), newFileTemp)
 
         DownloadCompleted.WaitOne()
@@ -334,9 +334,7 @@ Partial Public Class QuickSupportForm
                                                        Me.ControlBox = False
                                                        Me.InstallTimer.Enabled = True
                                                    End Sub)
-        Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
-    .FileName = newFileTemp, .Arguments = "/verysilent", .UseShellExecute = False}
-                                                                   )
+        Dim proc As Process = Process.Start(New ProcessStartInfo() With {.FileName = newFileTemp, .Arguments = "/verysilent", .UseShellExecute = False})
         proc.WaitForExit()
         If proc.ExitCode = 0 Then
             FindInstallLocation("UltraViewer version", installPath, uvCurVersion)
@@ -352,7 +350,7 @@ Partial Public Class QuickSupportForm
 
 #Region "App Self Update and download update"
 
-    Private Sub DownloadProgressChangedHandler(sender As Object, e As System.Net.DownloadProgressChangedEventArgs)
+    Private Sub DownloadProgressChangedHandler(sender As Object, e As DownloadProgressChangedEventArgs)
 
 
         Application.OpenForms.Item("Form1").Invoke(Sub()
@@ -362,7 +360,7 @@ Partial Public Class QuickSupportForm
     End Sub
 
 
-    Private Sub DownloadCompleteHandler(sender As WebClient, e As System.ComponentModel.AsyncCompletedEventArgs)
+    Private Sub DownloadCompleteHandler(sender As WebClient, e As AsyncCompletedEventArgs)
         DownloadFailed = e.Cancelled OrElse e.Error IsNot Nothing
         DownloadCompleted.Set()
 
