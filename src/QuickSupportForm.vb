@@ -348,7 +348,7 @@ Partial Public Class QuickSupportForm
 
     End Function
 
-#Region "App Self Update and download update"
+#Region "Setup download"
 
     Private Sub DownloadProgressChangedHandler(sender As Object, e As DownloadProgressChangedEventArgs)
 
