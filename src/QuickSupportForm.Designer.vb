@@ -33,7 +33,7 @@ Partial Class QuickSupportForm
         '
         Me.StatusLabel.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(163, Byte))
         Me.StatusLabel.Location = New System.Drawing.Point(9, 42)
-        Me.StatusLabel.Name = "lblStatus"
+        Me.StatusLabel.Name = "StatusLabel"
         Me.StatusLabel.Size = New System.Drawing.Size(396, 26)
         Me.StatusLabel.TabIndex = 3
         Me.StatusLabel.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -41,7 +41,7 @@ Partial Class QuickSupportForm
         'ProgressIndicator
         '
         Me.ProgressIndicator.Location = New System.Drawing.Point(12, 12)
-        Me.ProgressIndicator.Name = "ProgressBar1"
+        Me.ProgressIndicator.Name = "ProgressIndicator"
         Me.ProgressIndicator.Size = New System.Drawing.Size(393, 23)
         Me.ProgressIndicator.TabIndex = 2
         '

@@ -1,6 +1,6 @@
 Imports System.IO
 Imports System.Net
-Imports NameValueCollection = System.Collections.Specialized.NameValueCollection
+Imports System.Collections.Specialized
 Imports System.Text
 Imports System.ComponentModel
 Imports System.Threading
